@@ -5,8 +5,8 @@ Public Class ucConfigMain
 
     Public Event Reload(gewerkId As String, configID As Integer)
 
-    Friend WithEvents lDB As New Label With {.AutoSize = True, .Text = Functions.DBPath}
-    Friend WithEvents bReload As New Button With {.AutoSize = True, .Top = 24, .Text = "Neu laden"}
+    Private ReadOnly lDB As New Label With {.AutoSize = True, .Text = Functions.DBPath}
+    Private WithEvents bReload As New Button With {.AutoSize = True, .Top = 24, .Text = "Neu laden"}
 
     Public Sub New()
         Controls.Add(lDB)
