@@ -30,7 +30,7 @@ Public Class FMain
     Private Sub Reload(gewerkId As String, configID As Integer)
         Dim _selected As Integer = cbDBs.SelectedIndex
 
-        cbDBs.SelectedIndex = 0
+        cbDBs.SelectedIndex = -1
         cbDBs.SelectedIndex = _selected
     End Sub
 
@@ -95,10 +95,10 @@ Public Class FMain
     End Sub
 
     Private Sub cbDBs_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbDBs.SelectedIndexChanged
-        RKV.Config.Functions.DBPath = RKV.Config.Functions.DBFolder & _
-                                            "\" & Me.cbDBs.Items(Me.cbDBs.SelectedIndex)
         My.Settings.LastDB = Me.cbDBs.SelectedIndex
         If Me.cbDBs.SelectedIndex > -1 Then
+            RKV.Config.Functions.DBPath = RKV.Config.Functions.DBFolder & _
+                                                "\" & Me.cbDBs.Items(Me.cbDBs.SelectedIndex)
             Me.UcConfigMain1.Visible = True
         End If
     End Sub

@@ -145,11 +145,23 @@ Public Class FMainTests
     Public Sub ReloadEvent_SelectsTheSameDBAgain()
         Settings.LastDB = 1
         Start()
-        RKV.Config.Functions.DBPath = ""
-        m_Form.UcConfigMain1.Controls.OfType(Of Button)().Single().PerformClick()
+        Dim reload As Button = m_Form.UcConfigMain1.Controls.OfType(Of Button)().Single()
+        For Each index As Integer In {1, 0}
+            m_Form.cbDBs.SelectedIndex = index
+            RKV.Config.Functions.DBPath = ""
+            reload.PerformClick()
 
-        Assert.Equal(1, m_Form.cbDBs.SelectedIndex)
-        Assert.Equal(m_RKV & "\ConfigDB\b.sqldef", ShownDB())
+            Assert.Equal(index, m_Form.cbDBs.SelectedIndex)
+            Assert.Equal(index, Settings.LastDB)
+            Assert.Equal(m_RKV & "\ConfigDB\" & m_Form.cbDBs.SelectedItem, ShownDB())
+        Next
+
+        ' With no DB left in ConfigDB, the reload leaves the empty list as it is.
+        File.Delete(m_RKV & "\ConfigDB\a.mdb")
+        File.Delete(m_RKV & "\ConfigDB\b.sqldef")
+        m_Form.bReloadAll.PerformClick()
+        reload.PerformClick()
+        Assert.Empty(m_Form.cbDBs.Items)
     End Sub
 
     <Fact>
