@@ -23,7 +23,7 @@ Public Class FMain
 
             CloudServices.CloudServices.CurrentUser = New CloudServices.CloudUser(
                                 My.Settings.CloudURL, My.Settings.CloudUSER,
-                                cipher.DecryptData(My.Settings.CloudPASSWORD))
+                                DecryptPassword(cipher, My.Settings.CloudPASSWORD))
         End If
     End Sub
 
@@ -136,7 +136,6 @@ Public Class FMain
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles btCloudLogin.Click
         Try
-            Dim oCipher As Object
             Dim cipher As Object
             Dim dialog As New CloudServices.FLoginDialog
 
@@ -146,20 +145,19 @@ Public Class FMain
 
                 Try
                     cipher = New CloudServices.Crypto.Simple3Des(dialog.Username)
-                    dialog.Passwort = cipher.DecryptData(My.Settings.CloudPASSWORD)
+                    dialog.Passwort = DecryptPassword(cipher, My.Settings.CloudPASSWORD)
                 Catch ex As CryptographicException
                     MsgBox(ex.Message)
                 End Try
             End If
 
             If dialog.ShowDialog = True Then
-                oCipher = New CloudServices.Crypto.Simple3Des(dialog.Username)
-
                 CloudServices.CloudServices.CurrentUser = New CloudServices.CloudUser(dialog.CloudUrl, dialog.Username, dialog.Passwort)
 
                 My.Settings.CloudURL = CloudServices.CloudServices.CurrentUser.URL
                 My.Settings.CloudUSER = CloudServices.CloudServices.CurrentUser.UserName
-                My.Settings.CloudPASSWORD = oCipher.EncryptData(CloudServices.CloudServices.CurrentUser.Password)
+                My.Settings.CloudPASSWORD = Convert.ToBase64String(ProtectedData.Protect(Encoding.UTF8.GetBytes(
+                                CloudServices.CloudServices.CurrentUser.Password), Nothing, DataProtectionScope.CurrentUser))
                 My.Settings.Save()
 
             End If
@@ -170,4 +168,14 @@ Public Class FMain
         End Try
 
     End Sub
+
+    ''' <summary>Decrypts the saved cloud password, which is bound to this Windows account; one that
+    ''' was saved with the user name's cipher before is still read with that cipher.</summary>
+    Private Function DecryptPassword(cipher As CloudServices.Crypto.Simple3Des, password As String) As String
+        Try
+            Return Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(password), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As CryptographicException
+            Return cipher.DecryptData(password)
+        End Try
+    End Function
 End Class

@@ -214,8 +214,14 @@ Public Class FMainTests
         Dim user = Global.CloudServices.CloudServices.CurrentUser
         Assert.Equal({"https://cloud2.test", "bert", "neu"}, {user.URL, user.UserName, user.Password})
         Assert.Equal({"https://cloud2.test", "bert"}, {Settings.CloudURL, Settings.CloudUSER})
+        ' The password is saved bound to this account, not to the user name saved beside it,
+        ' and the next start signs in with it.
         Assert.NotEqual("neu", Settings.CloudPASSWORD)
-        Assert.Equal("neu", New Simple3Des("bert").DecryptData(Settings.CloudPASSWORD))
+        Assert.Equal("neu", Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(Settings.CloudPASSWORD), Nothing, DataProtectionScope.CurrentUser)))
+        m_Form.Dispose()
+        Global.CloudServices.CloudServices.CurrentUser = Nothing
+        Start()
+        Assert.Equal("neu", Global.CloudServices.CloudServices.CurrentUser.Password)
     End Sub
 
     <Fact>
