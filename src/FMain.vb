@@ -10,7 +10,7 @@ Public Class FMain
     Private Const m_IMG As String = "\img"
 
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ttInfo.SetToolTip(bBrowse, "RKV- Ordner auswählen")
         ttInfo.SetToolTip(bExplorer, "RKV- Ordner öffnen")
         ttInfo.SetToolTip(bReloadAll, "Aktualisieren")
@@ -107,7 +107,7 @@ Public Class FMain
         Call GetDBs(False)
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles bExplorer.Click
+    Private Sub bExplorer_Click(sender As Object, e As EventArgs) Handles bExplorer.Click
         Try
             Dim m_ProcessName As String = "explorer """ & tbRKVPath.Text & """"
             Shell(m_ProcessName, AppWinStyle.NormalFocus)
@@ -134,7 +134,7 @@ Public Class FMain
 
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles btCloudLogin.Click
+    Private Sub btCloudLogin_Click(sender As Object, e As EventArgs) Handles btCloudLogin.Click
         Try
             Dim cipher As Object
             Dim dialog As New CloudServices.FLoginDialog
