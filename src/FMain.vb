@@ -109,8 +109,7 @@ Public Class FMain
 
     Private Sub bExplorer_Click(sender As Object, e As EventArgs) Handles bExplorer.Click
         Try
-            Dim m_ProcessName As String = "explorer """ & tbRKVPath.Text & """"
-            Shell(m_ProcessName, AppWinStyle.NormalFocus)
+            Shell("explorer """ & tbRKVPath.Text & """", AppWinStyle.NormalFocus)
         Catch ex As Exception
             MsgBox("Fehler beim öffnen des Ordners """ & tbRKVPath.Text _
                     & """." & vbNewLine & ex.ToString)
@@ -136,7 +135,7 @@ Public Class FMain
 
     Private Sub btCloudLogin_Click(sender As Object, e As EventArgs) Handles btCloudLogin.Click
         Try
-            Dim cipher As Object
+            Dim cipher As CloudServices.Crypto.Simple3Des
             Dim dialog As New CloudServices.FLoginDialog
 
             If CloudServices.CloudServices.CurrentUser IsNot Nothing And My.Settings.CloudUSER IsNot "" Then
